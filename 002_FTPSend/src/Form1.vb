@@ -56,8 +56,8 @@ Public Class Form1
             MyPath = Application.StartupPath & "\settings.ini"
             IniPath = Application.StartupPath & "\FTPSend.ini"
         Else
-            MyPath = Environment.GetEnvironmentVariable("public") & "\brightlane\settings.ini"
-            IniPath = Environment.GetEnvironmentVariable("public") & "\brightlane\FTPSend.ini"
+            MyPath = Environment.GetEnvironmentVariable("public") & "\second opinion\settings.ini"
+            IniPath = Environment.GetEnvironmentVariable("public") & "\second opinion\FTPSend.ini"
         End If
 
         myIniFile = New IniFile.IniFile(MyPath, False)

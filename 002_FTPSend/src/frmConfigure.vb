@@ -45,7 +45,7 @@ Public Class frmConfigure
         If test = True Then
             MyPath = Application.StartupPath & "\settings.ini"
         Else
-            MyPath = Environment.GetEnvironmentVariable("public") & "\miteren\settings.ini"
+            MyPath = Environment.GetEnvironmentVariable("public") & "\second opinion\settings.ini"
         End If
         myIniFile = New IniFile.IniFile(MyPath, False)
         ' If Locations has no DocumentPath, doctemp stays empty and the file names below become
@@ -189,8 +189,8 @@ Public Class frmConfigure
             ' that was found.
             DESTo = Application.StartupPath & "\FTPSend.ini"
         Else
-            MyPath = Environment.GetEnvironmentVariable("public") & "\miteren\settings.ini"
-            DESTo = Environment.GetEnvironmentVariable("public") & "\miteren\FTPSend.ini"
+            MyPath = Environment.GetEnvironmentVariable("public") & "\second opinion\settings.ini"
+            DESTo = Environment.GetEnvironmentVariable("public") & "\second opinion\FTPSend.ini"
         End If
         myIniFile = New IniFile.IniFile(MyPath, False)
         Dim myKeys As ArrayList = myIniFile.GetKeys("Locations")
