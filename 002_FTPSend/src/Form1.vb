@@ -283,7 +283,7 @@ Public Class Form1
     End Sub
     Private Sub SetlblEmailVisible(ByVal val As Boolean)
 
-        If lblEmail.InvokeRequired Then
+        If Me.InvokeRequired Then
             Dim d As New SetlblEmailVisibleCallback(AddressOf SetlblEmailVisible)
             Me.Invoke(d, New Object() {val})
         Else
@@ -293,7 +293,7 @@ Public Class Form1
 
     Private Sub SetlblEmailText(ByVal val As String)
 
-        If lblEmail.InvokeRequired Then
+        If Me.InvokeRequired Then
             Dim d As New SetlblEmailTextCallback(AddressOf SetlblEmailText)
             Me.Invoke(d, New Object() {val})
         Else
@@ -445,9 +445,9 @@ Public Class Form1
     Private Sub Done()
         On Error Resume Next
         Progress.Abort()
-        lblPercent.Text = "Complete: 100%"
-        ProgressBar1.Value = 100
-        lblETA.Text = "Remaining Time: 0:00:00"
+        SetPercent("100")
+        SetProgress(100)
+        SetETA("0:00:00")
         File.Delete(borFileName.ToString)
 
         If complete = True Then
