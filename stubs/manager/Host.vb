@@ -3,7 +3,7 @@
 ' starts a document with the parameters on its command line ("Configure", or the path of the
 ' document to send, with backslashes), pumps messages while a form of the add-in is open, then
 ' tells the add-in that the application quits.
-Module Host
+Public Module Host
     Private Const APPQUITTING As Integer = 8
 
     Public Class SecurityManager
