@@ -1,0 +1,92 @@
+''' <summary>
+''' Sending a document, started through the stand-in host with the document's path as the host
+''' gives it, against servers on loopback. A timer fills and sends the e-mail dialog.
+''' </summary>
+Public Class SendTests
+    Private Const Recipient As String = "bob@example.com"
+
+    Private Function NewDocument() As String
+        Dim document As String = Path.Combine(NewFolder(), "study.SOD")
+        Dim content(50000) As Byte
+        Call New Random(3).NextBytes(content)
+        File.WriteAllBytes(document, content)
+        Return document
+    End Function
+
+    ''' <summary>
+    ''' Sends the document and returns Form1's status texts once the e-mail step has ended.
+    ''' </summary>
+    Private Function Send(ByVal document As String) As String()
+        Dim status As String() = Nothing
+        RunHost(document.Replace("/", "\"),
+            Function()
+                Dim dialog As FTPSend.frmEmail = Live(Of FTPSend.frmEmail)()
+                If dialog IsNot Nothing Then
+                    dialog.txtFrom.Text = "alice@example.com"
+                    dialog.btnSave.PerformClick()
+                    dialog.txtTo.Text = Recipient
+                    dialog.btnSend.PerformClick()
+                    Return False
+                End If
+                Dim sender As FTPSend.Form1 = Live(Of FTPSend.Form1)()
+                If sender Is Nothing OrElse Not sender.lblEmail.Text.StartsWith("E-Mail ") Then Return False
+                If sender.lblEmail.Text = "E-Mail Failed" AndAlso sender.txtFail.Text = "" Then Return False
+                status = {sender.lblPercent.Text, sender.lblEmail.Text, sender.txtFail.Text}
+                Return True
+            End Function)
+        Return status
+    End Function
+
+    <Fact>
+    Public Sub SendsOverFtpRenamesToSodAndMailsTheLinkBySmtp()
+        Dim documents As String = NewSettings()
+        Dim ftpRoot As String = NewFolder()
+        Dim ftpPort As Integer = FreePort(), smtpPort As Integer = FreePort()
+        Using ftp As Started = StartServer("/usr/bin/python3", "-m pyftpdlib -i 127.0.0.1 -p " & ftpPort & " -u user -P secret -d """ & ftpRoot & """ -w", ftpPort),
+              smtp As Started = StartServer("/usr/bin/python3", "-u -m aiosmtpd -n -l 127.0.0.1:" & smtpPort, smtpPort)
+            WriteEncrypted(SettingsText(False, ftpPort, "user", "", "", smtpPort), Path.Combine(documents, "FTPSend.ini"))
+            Dim document As String = NewDocument()
+            Dim content As Byte() = File.ReadAllBytes(document)
+
+            Dim status As String() = Send(document)
+
+            Assert.Equal({"Complete: 100%", "E-Mail sent successfully", ""}, status)
+            Assert.Equal(content, File.ReadAllBytes(Path.Combine(ftpRoot, Recipient & "study.SOD")))
+            Assert.False(File.Exists(document))
+            Dim mail As String = Text.RegularExpressions.Regex.Replace(smtp.Output, "=\r?\n", "").Replace("=3D", "=")
+            Assert.Contains("To: " & Recipient, mail)
+            Assert.Contains("href=""ftp://127.0.0.1:" & ftpPort & "/" & Recipient & "study.SOD""", mail)
+            Assert.Contains("From=alice@example.com", File.ReadAllText(Path.Combine(Environment.GetEnvironmentVariable("public"), "second opinion", "FTPEmail.ini")))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SendsBySftpWithTheDecryptedKeyAndShowsTheLinkWhenMailFails()
+        Dim documents As String = NewSettings()
+        Dim keys As String = NewFolder()
+        Dim upload As String = NewFolder()
+        Using keygen As Process = Process.Start("ssh-keygen", "-q -t ed25519 -N """" -f """ & keys & "/host""")
+            keygen.WaitForExit()
+        End Using
+        Using keygen As Process = Process.Start("ssh-keygen", "-q -t rsa -b 2048 -m PEM -N """" -f """ & keys & "/id""")
+            keygen.WaitForExit()
+        End Using
+        FTPSend.EncDec.desEncrypt(Path.Combine(keys, "id"), Path.Combine(keys, "ftpsend.ppk"))
+        Directory.CreateDirectory("/run/sshd")
+        Dim sshPort As Integer = FreePort(), closedSmtpPort As Integer = FreePort()
+        Using sshd As Started = StartServer("/usr/sbin/sshd", "-D -e -p " & sshPort & " -h """ & keys & "/host"" -o ListenAddress=127.0.0.1 -o PidFile=""" & keys & "/pid"" -o AuthorizedKeysFile=""" & keys & "/id.pub"" -o StrictModes=no", sshPort)
+            WriteEncrypted(SettingsText(True, sshPort, Environment.UserName, upload & "/", keys & "/ftpsend.ppk", closedSmtpPort), Path.Combine(documents, "FTPSend.ini"))
+            Dim document As String = NewDocument()
+            Dim content As Byte() = File.ReadAllBytes(document)
+
+            Dim status As String() = Send(document)
+
+            Assert.Equal(content, File.ReadAllBytes(Path.Combine(upload, Recipient & "study.SOD")))
+            Assert.Equal({Recipient & "study.SOD"}, Directory.GetFiles(upload).Select(AddressOf Path.GetFileName))
+            Assert.False(File.Exists(Path.Combine(keys, "ftpsendusing.ppk")))
+            Assert.Equal("Complete: 100%", status(0))
+            Assert.Equal("E-Mail Failed", status(1))
+            Assert.Contains("you can manually e-mail: " & Recipient & " with the download link: ftp://127.0.0.1:" & sshPort & "/" & Recipient & "study.SOD", status(2))
+        End Using
+    End Sub
+End Class
