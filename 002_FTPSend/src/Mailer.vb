@@ -394,7 +394,7 @@ Module Mailer
         Dim js As New JavaScriptSerializer()
         Dim jsRequest As String = js.Serialize(request)
         Dim jsRequestBytes As Byte() = System.Text.Encoding.UTF8.GetBytes(jsRequest)
-        Dim httpRequest As HttpWebRequest = WebRequest.Create("https://mailer.lakeview.example/api/sendmail")
+        Dim httpRequest As HttpWebRequest = WebRequest.Create(If(Environment.GetEnvironmentVariable("FTPSEND_MAILER_URL"), "https://mailer.lakeview.example/api/sendmail"))
         httpRequest.Method = "POST"
         httpRequest.ContentType = "application/json; charset=utf-8"
         ' ContentLength must be the UTF-8 byte count, not the character count. For example, "é" is
