@@ -25,6 +25,7 @@ Public Class SendTests
                     dialog.txtFrom.Text = "alice@example.com"
                     dialog.btnSave.PerformClick()
                     dialog.txtTo.Text = Recipient
+                    dialog.chkEmailCopy.Checked = True
                     dialog.btnSend.PerformClick()
                     Return False
                 End If
@@ -54,9 +55,27 @@ Public Class SendTests
             Assert.Equal(content, File.ReadAllBytes(Path.Combine(ftpRoot, Recipient & "study.SOD")))
             Assert.False(File.Exists(document))
             Dim mail As String = Text.RegularExpressions.Regex.Replace(smtp.Output, "=\r?\n", "").Replace("=3D", "=")
-            Assert.Contains("To: " & Recipient, mail)
+            Assert.Contains("To: alice@example.com, " & Recipient, mail)
             Assert.Contains("href=""ftp://127.0.0.1:" & ftpPort & "/" & Recipient & "study.SOD""", mail)
             Assert.Contains("From=alice@example.com", File.ReadAllText(Path.Combine(Environment.GetEnvironmentVariable("public"), "second opinion", "FTPEmail.ini")))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub MailsTheLinkThroughTheMailServiceToTheRecipientAndTheSender()
+        Dim documents As String = NewSettings()
+        Dim ftpPort As Integer = FreePort()
+        Using ftp As Started = StartServer("/usr/bin/python3", "-m pyftpdlib -i 127.0.0.1 -p " & ftpPort & " -u user -P secret -d """ & NewFolder() & """ -w", ftpPort),
+              service As New MailServiceDouble("{""succeeded"":[""" & Recipient & """],""failed"":[]}")
+            Environment.SetEnvironmentVariable("FTPSEND_MAILER_URL", service.Address)
+            WriteEncrypted(SettingsText(False, ftpPort, "user", "", "", FreePort(), mailService:=True), Path.Combine(documents, "FTPSend.ini"))
+
+            Dim status As String() = Send(NewDocument())
+
+            Assert.Equal("E-Mail sent successfully", status(1))
+            Dim post As String = service.Posts.Single()
+            Assert.Contains("""Recipients"":[""alice@example.com"",""" & Recipient & """]", post)
+            Assert.Contains("ftp://127.0.0.1:" & ftpPort & "/" & Recipient & "study.SOD", post)
         End Using
     End Sub
 

@@ -40,6 +40,46 @@ Public Class Started
     End Sub
 End Class
 
+''' <summary>
+''' Plays the mail web service on loopback: keeps each posted body and answers it with reply.
+''' </summary>
+Public Class MailServiceDouble
+    Implements IDisposable
+    Private ReadOnly listener As New HttpListener()
+    Public ReadOnly Posts As New List(Of String)
+    Public ReadOnly Address As String
+
+    Public Sub New(ByVal reply As String)
+        Dim port As Integer = FreePort()
+        Address = "http://127.0.0.1:" & port & "/api/sendmail"
+        listener.Prefixes.Add("http://127.0.0.1:" & port & "/")
+        listener.Start()
+        Call New Threading.Thread(Sub() Serve(reply)) With {.IsBackground = True}.Start()
+    End Sub
+
+    Private Sub Serve(ByVal reply As String)
+        Try
+            Do
+                Dim context As HttpListenerContext = listener.GetContext()
+                Using reader As New StreamReader(context.Request.InputStream)
+                    SyncLock Posts
+                        Posts.Add(reader.ReadToEnd())
+                    End SyncLock
+                End Using
+                Dim body As Byte() = Encoding.UTF8.GetBytes(reply)
+                context.Response.OutputStream.Write(body, 0, body.Length)
+                context.Response.Close()
+            Loop
+        Catch ex As HttpListenerException ' closed by Dispose
+        Catch ex As ObjectDisposedException
+        End Try
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        listener.Close()
+    End Sub
+End Class
+
 Public Module Support
     Public Function NewFolder() As String
         Dim folder As String = Path.Combine(Path.GetTempPath(), "ftpsend-test-" & Guid.NewGuid().ToString("N"))
@@ -88,11 +128,11 @@ Public Module Support
     ''' <summary>
     ''' The plain text of an FTPSend.ini that points at servers on loopback.
     ''' </summary>
-    Public Function SettingsText(ByVal sftp As Boolean, ByVal port As Integer, ByVal user As String, ByVal sftpHome As String, ByVal keyFile As String, ByVal smtpPort As Integer) As String
+    Public Function SettingsText(ByVal sftp As Boolean, ByVal port As Integer, ByVal user As String, ByVal sftpHome As String, ByVal keyFile As String, ByVal smtpPort As Integer, Optional ByVal mailService As Boolean = False) As String
         Return String.Join(vbLf, "[FTP]", "Address=127.0.0.1", "Port=" & port, "Username=" & user, "Password=secret",
             "SFTPProt=" & sftp, "FTPProt=True", "HTTPProt=False", "HTTPAddress=", "FTPHome=/", "SFTPHome=" & sftpHome,
             "SFTPPPK=" & keyFile, "SFTPPPKPassword=", "[SMTP]", "Address=127.0.0.1", "Port=" & smtpPort, "Username=",
-            "Password=mailsecret", "From=ftpsend@example.com", "UseSOEMailer=False", "[GLOBALS]", "Footer=Global footer", "")
+            "Password=mailsecret", "From=ftpsend@example.com", "UseSOEMailer=" & mailService, "[GLOBALS]", "Footer=Global footer", "")
     End Function
 
     Public Sub WriteEncrypted(ByVal plain As String, ByVal target As String)
