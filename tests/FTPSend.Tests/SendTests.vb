@@ -13,6 +13,10 @@ Public Class SendTests
         Return document
     End Function
 
+    Private Function StartFtpServer(ByVal root As String, ByVal port As Integer) As Started
+        Return StartServer("/usr/bin/python3", "-m pyftpdlib -i 127.0.0.1 -p " & port & " -u user -P secret -d """ & root & """ -w", port)
+    End Function
+
     ''' <summary>
     ''' Sends the document and returns Form1's status texts once the e-mail step has ended.
     ''' </summary>
@@ -43,7 +47,7 @@ Public Class SendTests
         Dim documents As String = NewSettings()
         Dim ftpRoot As String = NewFolder()
         Dim ftpPort As Integer = FreePort(), smtpPort As Integer = FreePort()
-        Using ftp As Started = StartServer("/usr/bin/python3", "-m pyftpdlib -i 127.0.0.1 -p " & ftpPort & " -u user -P secret -d """ & ftpRoot & """ -w", ftpPort),
+        Using ftp As Started = StartFtpServer(ftpRoot, ftpPort),
               smtp As Started = StartServer("/usr/bin/python3", "-u -m aiosmtpd -n -l 127.0.0.1:" & smtpPort, smtpPort)
             WriteEncrypted(SettingsText(False, ftpPort, "user", "", "", smtpPort), Path.Combine(documents, "FTPSend.ini"))
             Dim document As String = NewDocument()
@@ -65,7 +69,7 @@ Public Class SendTests
     Public Sub MailsTheLinkThroughTheMailServiceToTheRecipientAndTheSender()
         Dim documents As String = NewSettings()
         Dim ftpPort As Integer = FreePort()
-        Using ftp As Started = StartServer("/usr/bin/python3", "-m pyftpdlib -i 127.0.0.1 -p " & ftpPort & " -u user -P secret -d """ & NewFolder() & """ -w", ftpPort),
+        Using ftp As Started = StartFtpServer(NewFolder(), ftpPort),
               service As New MailServiceDouble("{""succeeded"":[""" & Recipient & """],""failed"":[]}")
             Environment.SetEnvironmentVariable("FTPSEND_MAILER_URL", service.Address)
             WriteEncrypted(SettingsText(False, ftpPort, "user", "", "", FreePort(), mailService:=True), Path.Combine(documents, "FTPSend.ini"))
