@@ -48,6 +48,9 @@ Module Module1
                 process_list(ender).CloseMainWindow()
                 Try
                     process_list(ender).Kill()
+                Catch exception_caught As System.ComponentModel.Win32Exception
+                    Console.WriteLine(vbCrLf & "Error: " & exception_caught.Message)
+                    Return False
                 Catch exception_caught As Exception
                 End Try
                 Try
@@ -64,6 +67,9 @@ Module Module1
                 process_list(ender).CloseMainWindow()
                 Try
                     process_list(ender).Kill()
+                Catch exception_caught As System.ComponentModel.Win32Exception
+                    Console.WriteLine(vbCrLf & "Error: " & exception_caught.Message)
+                    Return False
                 Catch exception_caught As Exception
                 End Try
                 Try
@@ -80,6 +86,9 @@ Module Module1
                 process_list(ender).CloseMainWindow()
                 Try
                     process_list(ender).Kill()
+                Catch exception_caught As System.ComponentModel.Win32Exception
+                    Console.WriteLine(vbCrLf & "Error: " & exception_caught.Message)
+                    Return False
                 Catch exception_caught As Exception
                 End Try
                 Try
@@ -96,6 +105,9 @@ Module Module1
                 process_list(ender).CloseMainWindow()
                 Try
                     process_list(ender).Kill()
+                Catch exception_caught As System.ComponentModel.Win32Exception
+                    Console.WriteLine(vbCrLf & "Error: " & exception_caught.Message)
+                    Return False
                 Catch exception_caught As Exception
                 End Try
                 Try
@@ -110,7 +122,7 @@ Module Module1
     End Function
     Public Function CloseSecondOpinionIfOpen() As Boolean
         Dim to_close As Boolean = True
-        Dim process_list As Process() = Process.GetProcessesByName("manager")
+        Dim process_list As Process() = Process.GetProcessesByName("manager").Concat(Process.GetProcessesByName("mmanager")).Concat(Process.GetProcessesByName("ftpsend")).Concat(Process.GetProcessesByName("soview")).ToArray()
         If (process_list.Length > 0) Then
             to_close = False
             Dim stop_here = False
