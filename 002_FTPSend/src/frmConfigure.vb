@@ -44,8 +44,10 @@ Public Class frmConfigure
         test = File.Exists(Application.StartupPath & "\settings.ini")
         If test = True Then
             MyPath = Application.StartupPath & "\settings.ini"
+            DESTo = Application.StartupPath & "\FTPSend.ini"
         Else
             MyPath = Environment.GetEnvironmentVariable("public") & "\second opinion\settings.ini"
+            DESTo = Environment.GetEnvironmentVariable("public") & "\second opinion\FTPSend.ini"
         End If
         myIniFile = New IniFile.IniFile(MyPath, False)
         ' If Locations has no DocumentPath, doctemp stays empty and the file names below become
@@ -203,9 +205,11 @@ Public Class frmConfigure
         Dim tempset As String
         tempset = doctemp & "\FTPSend.ini"
         ' If FTPSend.ini exists under the document path, it becomes both the read and the save
-        ' target. Otherwise settings.ini itself is decrypted here and is overwritten on save.
+        ' target. Otherwise the FTPSend.ini beside settings.ini is.
         If File.Exists(tempset) Then
             MyPath = doctemp & "\FTPSend.ini"
+        Else
+            MyPath = DESTo
         End If
         desDecrypt(MyPath, DESTo & "N")
         myIniFile = New IniFile.IniFile(DESTo & "N", False)

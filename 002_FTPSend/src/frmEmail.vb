@@ -93,9 +93,12 @@ Public Class frmEmail
             End If
         Next
 
-        ' A DocumentPath under Locations takes priority when that folder holds FTPSend.ini.
+        ' A DocumentPath under Locations takes priority when that folder holds FTPSend.ini; else the
+        ' FTPSend.ini beside settings.ini is read.
         If (File.Exists(DocPath + "\FTPSend.ini")) Then
             MyPath = (DocPath + "\FTPSend.ini")
+        Else
+            MyPath = TempPath
         End If
 
         ' The decrypted copy is read from TempPath plus "N" and deleted once the footer has been
