@@ -75,6 +75,8 @@ Public Class Form1
 
         If System.IO.File.Exists(docpath & "\FTPSend.ini") Then
             MyPath = docpath & "\FTPSend.ini"
+        Else
+            MyPath = IniPath
         End If
 
         Call EncDec.desDecrypt(MyPath, IniPath & "N")
@@ -452,6 +454,8 @@ Public Class Form1
 
         If complete = True Then
             If didit = False Then
+                ' A failed rename or mail is shown, and no link to a file left as .tmp is mailed.
+                On Error GoTo RenameFailed
                 If SFTPProt = True Then
                     Dim keyfile As New PrivateKeyFile(newPPKFullPath, SFTPPPKPassword)
                     Dim keyauth As New PrivateKeyAuthenticationMethod(Username, keyfile)
@@ -482,10 +486,17 @@ Public Class Form1
             End If
         End If
 
+RenameEnded:
+        On Error Resume Next
         If System.IO.File.Exists(newPPKFullPath) Then
             File.Delete(newPPKFullPath)
         End If
 
+        Exit Sub
+RenameFailed:
+        didit = True
+        MsgBox(Err.Description)
+        Resume RenameEnded
     End Sub
 
     Private Function GetEmailMessageToUse(dlLink As String) As String

@@ -4,6 +4,7 @@
 ''' </summary>
 Public Class SendTests
     Private Const Recipient As String = "bob@example.com"
+    Private footer As String
 
     Private Function NewDocument() As String
         Dim document As String = Path.Combine(NewFolder(), "study.SOD")
@@ -26,6 +27,7 @@ Public Class SendTests
             Function()
                 Dim dialog As FTPSend.frmEmail = Live(Of FTPSend.frmEmail)()
                 If dialog IsNot Nothing Then
+                    footer = dialog.txtGlobalFooter.Text
                     dialog.txtFrom.Text = "alice@example.com"
                     dialog.btnSave.PerformClick()
                     dialog.txtTo.Text = Recipient
@@ -34,6 +36,14 @@ Public Class SendTests
                     Return False
                 End If
                 Dim sender As FTPSend.Form1 = Live(Of FTPSend.Form1)()
+                ' A message box of the send is read and closed.
+                Dim box As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.GetType().Name = "MessageBoxForm")
+                If box IsNot Nothing Then
+                    status = {CStr(box.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(box))}
+                    box.Invoke(New MethodInvoker(AddressOf box.Close))
+                    Return False
+                End If
+                If status IsNot Nothing Then Return True
                 If sender Is Nothing OrElse Not sender.lblEmail.Text.StartsWith("E-Mail ") Then Return False
                 If sender.lblEmail.Text = "E-Mail Failed" AndAlso sender.txtFail.Text = "" Then Return False
                 status = {sender.lblPercent.Text, sender.lblEmail.Text, sender.txtFail.Text}
@@ -62,6 +72,42 @@ Public Class SendTests
             Assert.Contains("To: alice@example.com, " & Recipient, mail)
             Assert.Contains("href=""ftp://127.0.0.1:" & ftpPort & "/" & Recipient & "study.SOD""", mail)
             Assert.Contains("From=alice@example.com", File.ReadAllText(Path.Combine(Environment.GetEnvironmentVariable("public"), "second opinion", "FTPEmail.ini")))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub WithNoSettingsAtTheDocumentPathItReadsTheFTPSendIniBesideSettingsIni()
+        NewSettings()
+        Dim ftpRoot As String = NewFolder()
+        Dim ftpPort As Integer = FreePort()
+        Using ftp As Started = StartFtpServer(ftpRoot, ftpPort)
+            WriteEncrypted(SettingsText(False, ftpPort, "user", "", "", FreePort()), Path.Combine(Environment.GetEnvironmentVariable("public"), "second opinion", "FTPSend.ini"))
+
+            Send(NewDocument())
+
+            Assert.Equal("Global footer", footer)
+            Assert.True(File.Exists(Path.Combine(ftpRoot, Recipient & "study.SOD")))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ARenameThatTheServerRefusesIsShownAndNoLinkIsMailed()
+        Dim documents As String = NewSettings()
+        Dim ftpRoot As String = NewFolder()
+        Dim ftpPort As Integer = FreePort()
+        ' An account that may upload but not rename.
+        Dim server As String = "import sys;from pyftpdlib.authorizers import DummyAuthorizer as A;from pyftpdlib.handlers import FTPHandler as H;from pyftpdlib.servers import FTPServer as S;" &
+            "a=A();a.add_user('user','secret',sys.argv[1],perm='elrw');H.authorizer=a;S(('127.0.0.1',int(sys.argv[2])),H).serve_forever()"
+        Using ftp As Started = StartServer("/usr/bin/python3", "-c """ & server & """ """ & ftpRoot & """ " & ftpPort, ftpPort),
+              service As New MailServiceDouble("{""succeeded"":[""" & Recipient & """],""failed"":[]}")
+            Environment.SetEnvironmentVariable("FTPSEND_MAILER_URL", service.Address)
+            WriteEncrypted(SettingsText(False, ftpPort, "user", "", "", FreePort(), mailService:=True), Path.Combine(documents, "FTPSend.ini"))
+
+            Dim status As String() = Send(NewDocument())
+
+            Assert.Contains("(550)", status(0))
+            Assert.Empty(service.Posts)
+            Assert.True(File.Exists(Path.Combine(ftpRoot, Recipient & "study.tmp")))
         End Using
     End Sub
 
