@@ -18,15 +18,18 @@ Public Class EncDec
         Dim encryptor As ICryptoTransform
         encryptor = DES.CreateEncryptor(Key, IV)
         encStream = New CryptoStream(encryptedfile, encryptor, System.Security.Cryptography.CryptoStreamMode.Write)
-        While totlen < totraw
-            rawlen = rawfile.Read(rawdata, 0, 4096)
-            encStream.Write(rawdata, 0, rawlen)
-            totlen = Convert.ToInt32(totlen + (rawlen / DES.BlockSize * DES.BlockSize))
-            Console.WriteLine("Processed {0} bytes, {1} bytes total", rawlen, totlen)
-        End While
-        encStream.Close()
-        encryptedfile.Close()
-        rawfile.Close()
+        Try
+            While totlen < totraw
+                rawlen = rawfile.Read(rawdata, 0, 4096)
+                encStream.Write(rawdata, 0, rawlen)
+                totlen = Convert.ToInt32(totlen + (rawlen / DES.BlockSize * DES.BlockSize))
+                Console.WriteLine("Processed {0} bytes, {1} bytes total", rawlen, totlen)
+            End While
+            encStream.Close()
+        Finally
+            encryptedfile.Close()
+            rawfile.Close()
+        End Try
     End Sub
     Shared Sub desDecrypt(ByVal ffrom As String, ByVal fto As String)
         Dim flen As Long = 0
@@ -45,14 +48,17 @@ Public Class EncDec
         Dim decryptor As ICryptoTransform
         decryptor = DES.CreateDecryptor(Key, IV)
         decStream = New CryptoStream(encryptedfile, decryptor, System.Security.Cryptography.CryptoStreamMode.Write)
-        While totlen < totraw
-            rawlen = rawfile.Read(rawdata, 0, 4096)
-            decStream.Write(rawdata, 0, rawlen)
-            totlen = Convert.ToInt32(totlen + (rawlen / DES.BlockSize * DES.BlockSize))
-            Console.WriteLine("Processed {0} bytes, {1} bytes total", rawlen, totlen)
-        End While
-        decStream.Close()
-        encryptedfile.Close()
-        rawfile.Close()
+        Try
+            While totlen < totraw
+                rawlen = rawfile.Read(rawdata, 0, 4096)
+                decStream.Write(rawdata, 0, rawlen)
+                totlen = Convert.ToInt32(totlen + (rawlen / DES.BlockSize * DES.BlockSize))
+                Console.WriteLine("Processed {0} bytes, {1} bytes total", rawlen, totlen)
+            End While
+            decStream.Close()
+        Finally
+            encryptedfile.Close()
+            rawfile.Close()
+        End Try
     End Sub
 End Class

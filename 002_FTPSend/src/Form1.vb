@@ -258,6 +258,7 @@ Public Class Form1
 
         Catch ex As Exception
             isClosing = True
+            If fs IsNot Nothing Then fs.Close()
             MsgBox(ex.Message.ToString)
             Done()
             Me.Close()
@@ -373,7 +374,7 @@ Public Class Form1
         Dim minu As Long
         Dim sec As Long
 
-        If hours > 60 Then
+        If hours >= 60 Then
             minutes = hours / 60
             minutes = Math.Floor(minutes)
             tmpTotalSec = totalSec - (minutes * 3600)
@@ -423,6 +424,7 @@ Public Class Form1
                 Dim di As New IO.FileInfo(theFile)
                 SFTP.Upload(di, SFTPHome & Recipient + SArrayExt(0).ToString + ".tmp")
                 SFTP.Disconnect()
+                fs.Close()
             Else
                 Dim buffer(1023) As Byte
                 Dim bytesRead As Integer
@@ -439,6 +441,7 @@ Public Class Form1
             End If
             complete = True
         Catch ex As Exception
+            fs.Close()
             MsgBox(ex.Message.ToString)
         End Try
         Done()
@@ -463,6 +466,7 @@ Public Class Form1
                     Dim sftpRename As New SftpClient(conninfo)
                     sftpRename.Connect()
                     sftpRename.RenameFile(SFTPHome & Recipient + SArrayExt(0).ToString + ".tmp", SFTPHome & Recipient + SArrayExt(0).ToString + ".SOD")
+                    sftpRename.Disconnect()
                 Else
                     clsRequest = System.Net.WebRequest.Create(Server)
                     clsRequest.Credentials = New NetworkCredential(Username, Password)
