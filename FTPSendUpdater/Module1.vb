@@ -45,8 +45,8 @@ Module Module1
         process_list = Process.GetProcessesByName("manager")
         Do While process_list.Length > 0
             For ender As Integer = 0 To process_list.Length - 1
-                process_list(ender).CloseMainWindow()
                 Try
+                    process_list(ender).CloseMainWindow()
                     process_list(ender).Kill()
                 Catch exception_caught As System.ComponentModel.Win32Exception
                     Console.WriteLine(vbCrLf & "Error: " & exception_caught.Message)
@@ -64,8 +64,8 @@ Module Module1
         process_list = Process.GetProcessesByName("mmanager")
         Do While process_list.Length > 0
             For ender As Integer = 0 To process_list.Length - 1
-                process_list(ender).CloseMainWindow()
                 Try
+                    process_list(ender).CloseMainWindow()
                     process_list(ender).Kill()
                 Catch exception_caught As System.ComponentModel.Win32Exception
                     Console.WriteLine(vbCrLf & "Error: " & exception_caught.Message)
@@ -83,8 +83,8 @@ Module Module1
         process_list = Process.GetProcessesByName("ftpsend")
         Do While process_list.Length > 0
             For ender As Integer = 0 To process_list.Length - 1
-                process_list(ender).CloseMainWindow()
                 Try
+                    process_list(ender).CloseMainWindow()
                     process_list(ender).Kill()
                 Catch exception_caught As System.ComponentModel.Win32Exception
                     Console.WriteLine(vbCrLf & "Error: " & exception_caught.Message)
@@ -102,8 +102,8 @@ Module Module1
         process_list = Process.GetProcessesByName("soview")
         Do While process_list.Length > 0
             For ender As Integer = 0 To process_list.Length - 1
-                process_list(ender).CloseMainWindow()
                 Try
+                    process_list(ender).CloseMainWindow()
                     process_list(ender).Kill()
                 Catch exception_caught As System.ComponentModel.Win32Exception
                     Console.WriteLine(vbCrLf & "Error: " & exception_caught.Message)

@@ -82,6 +82,7 @@ Public Class UpdaterTests
             ' The updater runs without the right to end the processes of another account.
             Dim output As String = RunUpdater(Environment.GetEnvironmentVariable("public"), work, "1", "setpriv --bounding-set -kill")
             running.Kill()
+            running.WaitForExit()
 
             Assert.Equal(1, Text.RegularExpressions.Regex.Matches(output, "Error: ").Count)
             Assert.Empty(Directory.GetFiles(Path.Combine(work, Program)))
