@@ -192,11 +192,11 @@ Module Module1
         Dim so_ini As New IniFile.IniFile(settingspath, False)
         Dim locationsection As ArrayList
         locationsection = so_ini.GetKeys("Locations")
-        Dim localefumes As IEnumerator = locationsection.GetEnumerator
+        Dim location_keys As IEnumerator = locationsection.GetEnumerator
         Dim document_path As String = ""
-        While localefumes.MoveNext
-            If (localefumes.Current.Name = "DocumentPath") Then
-                document_path = localefumes.Current.value
+        While location_keys.MoveNext
+            If (location_keys.Current.Name = "DocumentPath") Then
+                document_path = location_keys.Current.value
             End If
 
         End While
