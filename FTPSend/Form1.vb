@@ -232,8 +232,8 @@ Public Class Form1
             FTPHome = "/"
         End If
 
-        Server = "ftp://" + FTPAddress + ":" + FTPPort + FTPHome + Recipient + SArrayExt(0).ToString + ".tmp"   'The name for the new file
-        theFile = borFileName.ToString    'The file which must be uploaded
+        Server = "ftp://" + FTPAddress + ":" + FTPPort + FTPHome + Recipient + SArrayExt(0) + ".tmp"   'The name for the new file
+        theFile = borFileName    'The file which must be uploaded
         Username = FTPUsername     'Username 
         Password = FTPPassword      'Password
 
@@ -259,7 +259,7 @@ Public Class Form1
         Catch ex As Exception
             isClosing = True
             If fs IsNot Nothing Then fs.Close()
-            MsgBox(ex.Message.ToString)
+            MsgBox(ex.Message)
             Done()
             Me.Close()
         End Try
@@ -322,7 +322,7 @@ Public Class Form1
     End Sub
     Private Sub SetTransRate(ByVal val As String)
         If lblTransRate.InvokeRequired Then
-            Dim d As New SetDurationCallback(AddressOf SetTransRate)
+            Dim d As New SetTransRateCallback(AddressOf SetTransRate)
             Me.Invoke(d, New Object() {val})
         Else
             lblTransRate.Text = "Avg Transfer Rate: " & val & " KB/s"
@@ -351,7 +351,7 @@ Public Class Form1
             Dim Progress As Integer = (totalRead * 100) / fileLength
             SetProgress(Progress)
             SetPercent(Progress.ToString())
-            SECtoTIME(Long.Parse(Prog), RemainingTime)
+            SECtoTIME(Prog, RemainingTime)
             SetDuration(RemainingTime)
 
             TransRate = Math.Round((totalRead / Prog) / 1000)
@@ -366,32 +366,31 @@ Public Class Form1
     End Sub
 
     Private Sub SECtoTIME(ByVal totalSec As Long, ByRef time As String)
-        Dim hours As Double = totalSec / 60
-        hours = Math.Floor(hours)
-        Dim minutes As Double
+        Dim totalMinutes As Double = totalSec / 60
+        totalMinutes = Math.Floor(totalMinutes)
+        Dim hours As Double
         Dim tmpTotalSec As Double
-        Dim seconds As Double
+        Dim minutes As Double
         Dim minu As Long
         Dim sec As Long
 
-        If hours >= 60 Then
-            minutes = hours / 60
+        If totalMinutes >= 60 Then
+            hours = totalMinutes / 60
+            hours = Math.Floor(hours)
+            tmpTotalSec = totalSec - (hours * 3600)
+            minutes = tmpTotalSec / 60
             minutes = Math.Floor(minutes)
-            tmpTotalSec = totalSec - (minutes * 3600)
-            seconds = tmpTotalSec / 60
-            seconds = Math.Floor(seconds)
-            sec = tmpTotalSec - (seconds * 60)
+            sec = tmpTotalSec - (minutes * 60)
         Else
-            minutes = 0
-            seconds = hours
-            sec = totalSec - (seconds * 60)
+            hours = 0
+            minutes = totalMinutes
+            sec = totalSec - (minutes * 60)
             sec = Math.Floor(sec)
         End If
 
-        minu = Long.Parse(CStr(seconds))
-        sec = Long.Parse(sec)
+        minu = minutes
 
-        time = minutes.ToString & ":" & minu.ToString("D2") & ":" & sec.ToString("D2")
+        time = hours.ToString & ":" & minu.ToString("D2") & ":" & sec.ToString("D2")
 
     End Sub
 
@@ -422,7 +421,7 @@ Public Class Form1
                 SFTP.Connect()
                 AddHandler SFTP.Uploading, AddressOf SFTPOnProgress
                 Dim di As New IO.FileInfo(theFile)
-                SFTP.Upload(di, SFTPHome & Recipient + SArrayExt(0).ToString + ".tmp")
+                SFTP.Upload(di, SFTPHome & Recipient + SArrayExt(0) + ".tmp")
                 SFTP.Disconnect()
                 fs.Close()
             Else
@@ -442,7 +441,7 @@ Public Class Form1
             complete = True
         Catch ex As Exception
             fs.Close()
-            MsgBox(ex.Message.ToString)
+            MsgBox(ex.Message)
         End Try
         Done()
     End Sub
@@ -453,7 +452,7 @@ Public Class Form1
         SetPercent("100")
         SetProgress(100)
         SetETA("0:00:00")
-        File.Delete(borFileName.ToString)
+        File.Delete(borFileName)
 
         If complete = True Then
             If didit = False Then
@@ -465,16 +464,15 @@ Public Class Form1
                     Dim conninfo As New ConnectionInfo(FTPAddress, CInt(FTPPort), Username, keyauth)
                     Dim sftpRename As New SftpClient(conninfo)
                     sftpRename.Connect()
-                    sftpRename.RenameFile(SFTPHome & Recipient + SArrayExt(0).ToString + ".tmp", SFTPHome & Recipient + SArrayExt(0).ToString + ".SOD")
+                    sftpRename.RenameFile(SFTPHome & Recipient + SArrayExt(0) + ".tmp", SFTPHome & Recipient + SArrayExt(0) + ".SOD")
                     sftpRename.Disconnect()
                 Else
                     clsRequest = System.Net.WebRequest.Create(Server)
                     clsRequest.Credentials = New NetworkCredential(Username, Password)
                     clsRequest.Method = WebRequestMethods.Ftp.Rename
-                    clsRequest.RenameTo = Recipient + SArrayExt(0).ToString + ".SOD"
+                    clsRequest.RenameTo = Recipient + SArrayExt(0) + ".SOD"
                     Dim responseStreamReader As String = ""
                     Using response As FtpWebResponse = clsRequest.GetResponse()
-                        Dim msg_length As Long = response.ContentLength
                         Using ResponseStream As IO.Stream = response.GetResponseStream()
                             Using reader As New IO.StreamReader(ResponseStream)
                                 responseStreamReader = reader.ReadToEnd
@@ -556,7 +554,7 @@ RenameFailed:
         BodyMessage.AppendLine("        <img src=""https://www.brightlane.example/images/logowide3in.png"" alt=""Logo"" class=""logo"">")
         BodyMessage.AppendLine("<p class=""small-note"" style=""text-align: center;margin: 5px;border-bottom: 1px solid #ccc;"">Brightlane Care Group, Inc. | contact@brightlane.example | 555-010-0100</p>")
         BodyMessage.AppendLine("        <p><strong>Brightlane Secured Document Sent From:</strong> <a href=""mailto:" & Sender & """>" & Sender & "</a></p>")
-        BodyMessage.AppendLine("        <p><a href=""" & dlLink & """>Click to Download SOD: " & SArrayExt(0).ToString & "</a><br />")
+        BodyMessage.AppendLine("        <p><a href=""" & dlLink & """>Click to Download SOD: " & SArrayExt(0) & "</a><br />")
         BodyMessage.AppendLine("        <span class=""small-note"">(If clicking does not work, right-click and select 'Save Link As')</span></p>")
         BodyMessage.AppendLine("<p class=""small-note"" style=""text-align: center;margin: 5px;"">For more information regarding FTPSend please visit: <a href=""https://www.brightlane.example/FTPSend"">https://www.brightlane.example/FTPSend</a></p>")
         BodyMessage.AppendLine("    </div>")
@@ -587,9 +585,9 @@ RenameFailed:
             Dim rB As String = Recipient.Replace(" ", "%20")
 
             If FTPProt = True Then
-                FTPLink = "ftp://" + FTPAddress + ":" + FTPPort + "/" + rB + SArrayExt(0).ToString + ".SOD"
+                FTPLink = "ftp://" + FTPAddress + ":" + FTPPort + "/" + rB + SArrayExt(0) + ".SOD"
             Else
-                FTPLink = "https://" + HTTPAddress + "/" + rB + SArrayExt(0).ToString + ".SOD"
+                FTPLink = "https://" + HTTPAddress + "/" + rB + SArrayExt(0) + ".SOD"
             End If
 
             Dim htmlBody As String = GetEmailMessageToUse(FTPLink)
@@ -603,7 +601,7 @@ RenameFailed:
                 Dim myRecipients As String() = Recipient.Split(";")
                 Dim rInt As Integer = 0
                 While rInt < myRecipients.Length
-                    mRequest.Recipients.Add(myRecipients(rInt).ToString)
+                    mRequest.Recipients.Add(myRecipients(rInt))
                     rInt += 1
                 End While
                 mRequest.HTMLMessageString = htmlBody
@@ -627,7 +625,7 @@ RenameFailed:
                 Dim myRecipients As String() = Recipient.Split(";")
                 Dim rInt As Integer = 0
                 While rInt < myRecipients.Length
-                    mail.To.Add(myRecipients(rInt).ToString)
+                    mail.To.Add(myRecipients(rInt))
                     rInt += 1
                 End While
 
@@ -649,7 +647,7 @@ RenameFailed:
             WinHeight.IsBackground = True
             WinHeight.Start()
 
-            txtFail.Text = ex.Message.ToString & Environment.NewLine & Environment.NewLine & "Since the file was uploaded successfully, you can manually e-mail: " & Recipient.ToString & " with the download link: " & FTPLink
+            txtFail.Text = ex.Message & Environment.NewLine & Environment.NewLine & "Since the file was uploaded successfully, you can manually e-mail: " & Recipient & " with the download link: " & FTPLink
         End Try
 
     End Sub
