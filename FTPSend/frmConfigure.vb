@@ -447,7 +447,7 @@ Public Class frmConfigure
     End Sub
 #End Region
 
-    Private Sub TextBox1_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtFooter.TextChanged
+    Private Sub txtFooter_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtFooter.TextChanged
         If Loaded = True Then btnSubmit.Enabled = True
     End Sub
 
@@ -491,7 +491,7 @@ Public Class frmConfigure
         End If
     End Sub
 
-    Private Sub TextBox1_TextChanged_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtSFTPPPKPassword.TextChanged
+    Private Sub txtSFTPPPKPassword_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtSFTPPPKPassword.TextChanged
         If Loaded = True Then btnSubmit.Enabled = True
     End Sub
 

@@ -105,15 +105,14 @@ Public Class frmEmail
         ' read.
         EncDec.desDecrypt(MyPath, TempPath + "N")
         myIniFile = New IniFile.IniFile(TempPath + "N", False)
-        Dim Value2 As String
+        Dim GlobalFooter As String
 
         keys = myIniFile.GetKeys("GLOBALS")
 
         For Each key In keys
             If (key.Name = "Footer") Then
-                Dim ReturnValue3 = key.value
-                Value2 = CType(ReturnValue3, String)
-                txtGlobalFooter.Text = Value2.Replace("</br>", System.Environment.NewLine)
+                GlobalFooter = key.value
+                txtGlobalFooter.Text = GlobalFooter.Replace("</br>", System.Environment.NewLine)
             End If
         Next
 
@@ -136,9 +135,8 @@ Public Class frmEmail
             ElseIf (key.Name = "Subject") Then
                 txtSubject.Text = key.value
             ElseIf (key.Name = "Footer") Then
-                Dim ReturnValue2 = key.value
-                Dim Value = CType(ReturnValue2, String)
-                txtMyFooter.Text = Value.Replace("</br>", System.Environment.NewLine)
+                Dim MyFooter As String = key.value
+                txtMyFooter.Text = MyFooter.Replace("</br>", System.Environment.NewLine)
             ElseIf (key.Name = "Copy") Then
                 ' Copy is saved with CStr, as "True" or "False", and converted back to Boolean on
                 ' assignment.
