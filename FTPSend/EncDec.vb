@@ -2,7 +2,6 @@ Imports System.Security.Cryptography
 
 Public Class EncDec
     Shared Sub desEncrypt(ByVal ffrom As String, ByVal fto As String)
-        Dim flen As Long = 0
         Dim rawdata() As Byte = New [Byte](4096) {}
         Dim rawfile, encryptedfile As System.IO.FileStream
         Dim encStream As CryptoStream
@@ -32,7 +31,6 @@ Public Class EncDec
         End Try
     End Sub
     Shared Sub desDecrypt(ByVal ffrom As String, ByVal fto As String)
-        Dim flen As Long = 0
         Dim rawdata() As Byte = New [Byte](4096) {}
         Dim rawfile, encryptedfile As System.IO.FileStream
         Dim decStream As CryptoStream

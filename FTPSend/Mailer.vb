@@ -363,7 +363,7 @@ Module Mailer
         Dim post As New Post_SendMail()
         post.UseSslTls = True
         post.Host = "mail.lakeviewftp.example"
-        post.Port = "2525"
+        post.Port = 2525
         post.Username = "ftpsend@lakeviewftp.example"
         post.Password = "<SMTP_PASSWORD>"
 
